@@ -6,7 +6,7 @@ Imports System.Net
 Partial Public Class Form3
     Inherits System.Windows.Forms.Form
 
-    Dim allIP As Collection
+    Dim allIP As New Collection
     Dim checkxc As Integer
     Dim xcs As Integer
     ''' <summary>
@@ -585,7 +585,7 @@ err5:
             ListView1.Items(i).SubItems(6).Text = "正在检测..."
         Next
         For i = 0 To 9
-            allxc2(i) = New Thread(AddressOf proxytask2)
+            allxc2(i) = New Thread(AddressOf checkliveip)
             allxc2(i).Start()
             checkxc = checkxc + 1
             ' Starts are spaced 100 ms apart on the UI thread, so the window is blocked for about

@@ -7,6 +7,12 @@ Imports System.Data.SQLite
 Partial Public Class Form3
     Inherits System.Windows.Forms.Form
 
+    Dim quanbuurls As String
+    Dim zongshu, MP_LineNumber As Integer
+    Dim allurls As New Collection
+    Dim allxc() As Thread
+    Public tiquk As tiqukey = AddressOf tiqukeybox
+
     ''' <summary>
     ''' Worker loop for one crawl thread. ca picks the field to extract: "Keywords", "Title" or
     ''' "Description". Every exit path lowers MP_LineNumber, which Timer3_Tick watches to know when

@@ -37,6 +37,9 @@ Partial Public Class Form3
     Friend WithEvents Label11 As System.Windows.Forms.Label
     Friend WithEvents Label14 As System.Windows.Forms.Label
     Friend WithEvents PictureBox8 As System.Windows.Forms.PictureBox
+    Dim zkey As String
+    Dim zongkey As Integer
+    Public jieshu As jieshule = AddressOf jieshulebox
 
     Sub tiqukeybox(ByVal str As String, ByVal YesOrNo As Boolean)
         If YesOrNo = True Then
@@ -126,7 +129,7 @@ Partial Public Class Form3
     Private Sub Form3_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
 
     End Sub
-    Private Sub Form3_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Form3_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         SetClassLong(Me.Handle, GCL_STYLE, GetClassLong(Me.Handle, GCL_STYLE) Or CS_DROPSHADOW)
         TextBox6.Text = Now.Year & "-" & Now.Month & "-" & Now.Day
         ' Tables are created only together with a new file; an existing task.db is used as it is.
@@ -173,7 +176,7 @@ Partial Public Class Form3
         th.Start()
     End Sub
 
-    Private Sub Form3_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub Form3_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         End
 
     End Sub
