@@ -51,11 +51,15 @@ Public Module Ui
         Loop
     End Sub
 
-    ''' <summary>Removes task.db and opens Form3 as the start does, which makes task.db anew.</summary>
-    Public Function OpenFresh() As Form3
+    ''' <summary>
+    ''' Removes task.db, opens Form3 as the start does, which makes task.db anew, and clicks the
+    ''' picture of the tab (1 to 4) whose buttons the test uses.
+    ''' </summary>
+    Public Function OpenFresh(Optional ByVal tab As Integer = 1) As Form3
         File.Delete(Path.Combine(Application.StartupPath, "task.db"))
         Dim window As New Form3()
         window.Show()
+        Click(window.Controls.Find("PictureBox" & (tab + 4), False)(0))
         Return window
     End Function
 
