@@ -1,0 +1,72 @@
+Imports System.Web
+
+Public Class SearchTests
+    Private Shared ReadOnly Related As New Dictionary(Of String, String()) From {
+        {"apple", {"apple pie", "apple juice"}},
+        {"pear", {"pear tart", "apple pie"}}}
+
+    ''' <summary>A results page in the shape that getSogoukeywords reads.</summary>
+    Private Shared Function SogouPage(ByVal url As String) As String
+        Dim key = If(HttpUtility.ParseQueryString(New Uri(url).Query)("query"), "")
+        Dim found As String() = Nothing
+        If Not Related.TryGetValue(key, found) Then Return "<table></table>"
+        Return "<table><tr>" & String.Join("", found.Select(Function(k) "<td><a href=""/web?query=" & k & """>" & k & "</a></td>")) & "</tr></table>"
+    End Function
+
+    Private Shared Function Start(ByVal window As Form3, ByVal seeds As String) As List(Of String)
+        File.WriteAllText(FileAt("seeds.txt"), seeds)
+        window.keytxt.Text = FileAt("seeds.txt")
+        window.ComboBox1.Text = "Sogou.com"
+        Return Ui.Run(Sub()
+                          window.Button31.PerformClick()
+                          Ui.WaitFor(Function() window.Button31.Enabled)
+                      End Sub)
+    End Function
+
+    <Fact>
+    Public Sub RunKeepsEachNewRelatedKeywordOnce()
+        Dim window As Form3 = Nothing
+        Dim found = FileAt("searchkeywords", Now.Year & "-" & Now.Month & "-" & Now.Day & ".txt")
+        File.Delete(found)
+        Using server = New LocalServer(AddressOf SogouPage).UseAsProxy()
+            Ui.Run(Sub() window = Ui.OpenFresh(1))
+            Assert.Equal({"提取完毕已经停止"}, Start(window, "apple" & vbCrLf & "pear" & vbCrLf))
+        End Using
+        Assert.Equal({"apple juice", "apple pie", "pear tart"}, File.ReadAllLines(found).OrderBy(Function(k) k))
+        Assert.Contains("当前共获得关键词：3个", window.GroupBox1.Text)
+        Assert.Contains("已经停止", window.TextBox2.Text)
+    End Sub
+
+    <Fact>
+    Public Sub StopEndsTheRunAndTheNextRunWorks()
+        Dim window As Form3 = Nothing
+        Using server = New LocalServer(Function(url)
+                                           Threading.Thread.Sleep(20000)
+                                           Return ""
+                                       End Function).UseAsProxy()
+            Ui.Run(Sub() window = Ui.OpenFresh(1))
+            File.WriteAllText(FileAt("seeds.txt"), "apple")
+            window.keytxt.Text = FileAt("seeds.txt")
+            Dim started = Now
+            Assert.Equal({"提取完毕已经停止"}, Ui.Run(Sub()
+                                                      window.Button31.PerformClick()
+                                                      Ui.WaitFor(Function() Now > started.AddSeconds(1))
+                                                      window.Button30.PerformClick()
+                                                      Ui.WaitFor(Function() window.Button31.Enabled)
+                                                  End Sub))
+            Assert.True(Now - started < TimeSpan.FromSeconds(10))
+        End Using
+        Using server = New LocalServer(AddressOf SogouPage).UseAsProxy()
+            Start(window, "pear")
+        End Using
+        Assert.Contains("当前共获得关键词：2个", window.GroupBox1.Text)
+    End Sub
+
+    <Fact>
+    Public Sub MissingSeedFileIsRefused()
+        Dim window As Form3 = Nothing
+        Ui.Run(Sub() window = Ui.OpenFresh(1))
+        window.keytxt.Text = FileAt("no such seeds.txt")
+        Assert.Equal({"请确认导入文件是否存在"}, Ui.Run(Sub() window.Button31.PerformClick()))
+    End Sub
+End Class
