@@ -55,57 +55,57 @@ Partial Public Class Form3
                                 zongshu += 1
                                 quanbuurls = quanbuurls + (newurl & vbCrLf)
                                 allurls.Add(newurl)
-                                Dim strContent
-                                If ca = "Keywords" Then
-                                    Dim pattern1 As String = "<meta[^>]*name\=""keywords""[^>]*content\=""(?<content>[^""]*)""[^>]*>"
-                                    Dim r1 As New Regex(pattern1)
-                                    Dim m1 As System.Text.RegularExpressions.MatchCollection = r1.Matches(html.ToString.ToLower)
-                                    ' Each match overwrites strContent, so only the last keywords
-                                    ' tag on the page is kept.
-                                    For Each mt1 As Match In m1
-                                        '遍历出网页Keywords
-                                        strContent = mt1.Groups("content").Value
-                                    Next
-                                End If
-                                If ca = "Title" Then
-                                    ' The content group excludes double quotes, so a title
-                                    ' containing one is not matched.
-                                    Dim pattern1 As String = "<title>(?<content>[^""]*)</title>"
-                                    Dim r1 As New Regex(pattern1)
-                                    Dim m1 As System.Text.RegularExpressions.MatchCollection = r1.Matches(html.ToString.ToLower)
-                                    For Each mt1 As Match In m1
-                                        '遍历出网页Title
-                                        strContent = mt1.Groups("content").Value
-                                    Next
-                                End If
-                                If ca = "Description" Then
-                                    Dim pattern1 As String = "<meta[^>]*name\=""description""[^>]*content\=""(?<content>[^""]*)""[^>]*>"
-                                    Dim r1 As New Regex(pattern1)
-                                    Dim m1 As System.Text.RegularExpressions.MatchCollection = r1.Matches(html.ToString.ToLower)
-                                    For Each mt1 As Match In m1
-                                        '遍历出网页Description
-                                        strContent = mt1.Groups("content").Value
-                                    Next
-                                End If
-                                ' Filter words are removed before splitting, so they cannot appear
-                                ' in any piece.
-                                strContent = guolvstr(strContent)
-                                ' With a non-empty separator present in the text, each piece goes
-                                ' to tiquk on the UI thread separately; otherwise the whole text
-                                ' is sent once.
-                                If Not InStr(strContent, jieduan.Text) = 0 And jieduan.Text <> "" Then
-                                    Dim mystr() As String = Split(strContent, jieduan.Text)
-                                    For f = 0 To UBound(mystr)
-                                        Me.Invoke(tiquk, mystr(f), True)
-                                    Next
-                                Else
-                                    Me.Invoke(tiquk, strContent, True)
-                                End If
                             End If
                         End If
                     End If
                 End If
             Next
+            Dim strContent
+            If ca = "Keywords" Then
+                Dim pattern1 As String = "<meta[^>]*name\=""keywords""[^>]*content\=""(?<content>[^""]*)""[^>]*>"
+                Dim r1 As New Regex(pattern1)
+                Dim m1 As System.Text.RegularExpressions.MatchCollection = r1.Matches(html.ToString.ToLower)
+                ' Each match overwrites strContent, so only the last keywords
+                ' tag on the page is kept.
+                For Each mt1 As Match In m1
+                    '遍历出网页Keywords
+                    strContent = mt1.Groups("content").Value
+                Next
+            End If
+            If ca = "Title" Then
+                ' The content group excludes double quotes, so a title
+                ' containing one is not matched.
+                Dim pattern1 As String = "<title>(?<content>[^""]*)</title>"
+                Dim r1 As New Regex(pattern1)
+                Dim m1 As System.Text.RegularExpressions.MatchCollection = r1.Matches(html.ToString.ToLower)
+                For Each mt1 As Match In m1
+                    '遍历出网页Title
+                    strContent = mt1.Groups("content").Value
+                Next
+            End If
+            If ca = "Description" Then
+                Dim pattern1 As String = "<meta[^>]*name\=""description""[^>]*content\=""(?<content>[^""]*)""[^>]*>"
+                Dim r1 As New Regex(pattern1)
+                Dim m1 As System.Text.RegularExpressions.MatchCollection = r1.Matches(html.ToString.ToLower)
+                For Each mt1 As Match In m1
+                    '遍历出网页Description
+                    strContent = mt1.Groups("content").Value
+                Next
+            End If
+            ' Filter words are removed before splitting, so they cannot appear
+            ' in any piece.
+            strContent = guolvstr(strContent)
+            ' With a non-empty separator present in the text, each piece goes
+            ' to tiquk on the UI thread separately; otherwise the whole text
+            ' is sent once.
+            If Not InStr(strContent, jieduan.Text) = 0 And jieduan.Text <> "" Then
+                Dim mystr() As String = Split(strContent, jieduan.Text)
+                For f = 0 To UBound(mystr)
+                    Me.Invoke(tiquk, mystr(f), True)
+                Next
+            Else
+                Me.Invoke(tiquk, strContent, True)
+            End If
             Thread.Sleep(100)
         End While
     End Sub
