@@ -361,8 +361,48 @@ ErrH:
         Next
     End Sub
 
+    ''' <summary>
+    ''' Imports a Google keyword CSV file: a header line, then "keyword,monthly searches,competition,
+    ''' currency,cost per click" a line. Keywords that checkggkey finds are skipped.
+    ''' </summary>
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
-
+        On Error GoTo ErrH
+        Dim step1, cols
+        Dim count3 As Integer = 0
+        Dim myconn As SQLiteConnection = Nothing
+        If TextBox1.Text <> "" And IO.File.Exists(TextBox1.Text) = True Then
+            step1 = Split(My.Computer.FileSystem.ReadAllText(TextBox1.Text, Encoding.Default), vbNewLine)
+            myconn = New SQLiteConnection("Data Source=" & Application.StartupPath & "\task.db")
+            myconn.Open()
+            Dim mytrans As Data.Common.DbTransaction = myconn.BeginTransaction
+            Dim mycmd As New SQLiteCommand("insert into ggkey(keyword,mssl,zhishu,huobi,djdj,ndate) values (@keyword,@mssl,@zhishu,@huobi,@djdj,@ndate)", myconn)
+            For i = 1 To UBound(step1)
+                cols = Split(step1(i), ",")
+                If cols(0) <> "" And checkggkey(cols(0)) = False Then
+                    mycmd.Parameters.Clear()
+                    mycmd.Parameters.AddWithValue("@keyword", cols(0))
+                    mycmd.Parameters.AddWithValue("@mssl", cols(1))
+                    mycmd.Parameters.AddWithValue("@zhishu", cols(2))
+                    mycmd.Parameters.AddWithValue("@huobi", cols(3))
+                    mycmd.Parameters.AddWithValue("@djdj", cols(4))
+                    mycmd.Parameters.AddWithValue("@ndate", Now.Year & "-" & Now.Month & "-" & Now.Day)
+                    mycmd.ExecuteNonQuery()
+                    count3 = count3 + 1
+                End If
+            Next
+            mytrans.Commit()
+            myconn.Close()
+            TextBox1.Text = ""
+            loadlistview2()
+            MsgBox("已导入成功关键词" & count3 & "条", vbOKOnly, "提示")
+        Else
+            MsgBox("请确认导入文件是否存在", vbOKOnly, "提示")
+        End If
+ErrH:
+        If Err.Number <> 0 Then
+            If myconn IsNot Nothing Then myconn.Close()
+            MsgBox("导入格式错误", vbOKOnly, "提示")
+        End If
     End Sub
     ''' <summary>
     ''' Exact-match lookup; "" &amp; qqun turns Nothing into an empty string before binding.

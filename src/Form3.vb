@@ -65,6 +65,7 @@ Partial Public Class Form3
                 ' The date is not zero-padded, so 7 May 2016 gives "2016-5-7.txt"; TextBox6 on
                 ' load uses the same format.
                 My.Computer.FileSystem.WriteAllText(Application.StartupPath & "\sitekeywords\" & Now.Year & "-" & Now.Month & "-" & Now.Day & ".txt", str & vbCrLf, True)
+                savekeyword(str)
             End If
         End If
     End Sub
@@ -95,8 +96,20 @@ Partial Public Class Form3
                 zkey = zkey & str & vbCrLf  '组合关键词
                 allkeywords.Add(str)
                 My.Computer.FileSystem.WriteAllText(Application.StartupPath & "\searchkeywords\" & Now.Year & "-" & Now.Month & "-" & Now.Day & ".txt", str & vbCrLf, True)
+                savekeyword(str)
             End If
         End If
+    End Sub
+    ''' <summary>
+    ''' Adds a keyword that tiqubox or tiqukeybox accepted to the keyword library (ListView3).
+    ''' </summary>
+    Sub savekeyword(ByVal str As String)
+        Dim conn As New SQLiteConnection("Data Source=" & Application.StartupPath & "\task.db")
+        conn.Open()
+        Dim cmd As New SQLiteCommand("insert into keywords(keyword) values (@keyword)", conn)
+        cmd.Parameters.AddWithValue("@keyword", str)
+        cmd.ExecuteNonQuery()
+        conn.Close()
     End Sub
     Sub hdlbox(ByVal str As String, ByVal YesOrNo As Boolean)
         If YesOrNo = True Then
