@@ -1,0 +1,58 @@
+Imports System.Diagnostics
+
+''' <summary>
+''' The account check ends the process, so it runs on the built program in a child process whose
+''' http_proxy points at a local server answering the check.
+''' </summary>
+Public Class ForcedLogoutTests
+    Private Shared Function Run(ByVal file As String, ByVal args As String, Optional ByVal proxy As LocalServer = Nothing) As Process
+        Dim start As New ProcessStartInfo(file, args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = Application.StartupPath}
+        If proxy IsNot Nothing Then start.EnvironmentVariables("http_proxy") = "http://127.0.0.1:" & proxy.Port
+        Return Process.Start(start)
+    End Function
+
+    ''' <summary>The id of the visible window with this title, or Nothing.</summary>
+    Private Shared Function WindowTitled(ByVal title As String) As String
+        Dim search = Run("xdotool", "search --onlyvisible --name .")
+        For Each id In search.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            If Run("xdotool", "getwindowname " & id).StandardOutput.ReadToEnd().Trim() = title Then Return id
+        Next
+        Return Nothing
+    End Function
+
+    Private Shared Function CheckServer(ByVal answer As String) As LocalServer
+        Return New LocalServer(Function(url) If(url.Contains("/wxsoftcheck.php?"), answer, Nothing))
+    End Function
+
+    <Fact>
+    Public Sub AnswerEightShowsTheForcedLogoutMessage()
+        Using server = CheckServer("8")
+            Dim program = Run("mono", "part.exe", server)
+            Try
+                Dim box As String = Nothing
+                Ui.WaitFor(Function()
+                               box = WindowTitled("提示")
+                               Return box IsNot Nothing
+                           End Function)
+                Run("xdotool", "mousemove --window " & box & " 97 52 click 1").WaitForExit()
+                Ui.WaitFor(Function() WindowTitled("提示") Is Nothing)
+            Finally
+                program.Kill()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OtherAnswerLetsTheProgramRunOn()
+        Using server = CheckServer("0")
+            Dim program = Run("mono", "part.exe", server)
+            Try
+                Ui.WaitFor(Function() server.Requests.Count >= 2)
+                Assert.False(program.HasExited)
+                Assert.Null(WindowTitled("提示"))
+            Finally
+                program.Kill()
+            End Try
+        End Using
+    End Sub
+End Class
