@@ -73,9 +73,10 @@ Partial Public Class Form3
         If YesOrNo = True Then
             MsgBox("您的账户已在别处登录，被迫下线", MsgBoxStyle.OkOnly, "提示")
             ' The form is disabled first so no further input is handled while the application
-            ' exits.
+            ' exits. End is called here: under Mono, End inside the FormClosing that Application.Exit
+            ' raises waits forever on the lock that Application.Exit holds.
             Me.Enabled = False
-            Application.Exit()
+            End
         End If
     End Sub
     Sub tiqubox(ByVal str As String, ByVal YesOrNo As Boolean)

@@ -2,11 +2,25 @@ Imports System.Diagnostics
 
 ''' <summary>
 ''' The account check ends the process, so it runs on the built program in a child process whose
-''' http_proxy points at a local server answering the check.
+''' http_proxy points at a local server answering the check, on an X display of its own so that
+''' the clicks reach no other window.
 ''' </summary>
 Public Class ForcedLogoutTests
+    Implements IDisposable
+    Private Const Display As String = ":93"
+    Private ReadOnly screen As Process = Process.Start("Xvfb", Display & " -screen 0 1280x1024x24")
+
+    Public Sub New()
+        Ui.WaitFor(Function() File.Exists("/tmp/.X11-unix/X93"))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Process.Start("kill", CStr(screen.Id)).WaitForExit()
+        screen.WaitForExit()
+    End Sub
     Private Shared Function Run(ByVal file As String, ByVal args As String, Optional ByVal proxy As LocalServer = Nothing) As Process
         Dim start As New ProcessStartInfo(file, args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = Application.StartupPath}
+        start.EnvironmentVariables("DISPLAY") = Display
         If proxy IsNot Nothing Then start.EnvironmentVariables("http_proxy") = "http://127.0.0.1:" & proxy.Port
         Return Process.Start(start)
     End Function
@@ -25,7 +39,7 @@ Public Class ForcedLogoutTests
     End Function
 
     <Fact>
-    Public Sub AnswerEightShowsTheForcedLogoutMessage()
+    Public Sub AnswerEightShowsTheForcedLogoutMessageAndEndsTheProgram()
         Using server = CheckServer("8")
             Dim program = Run("mono", "part.exe", server)
             Try
@@ -35,9 +49,9 @@ Public Class ForcedLogoutTests
                                Return box IsNot Nothing
                            End Function)
                 Run("xdotool", "mousemove --window " & box & " 97 52 click 1").WaitForExit()
-                Ui.WaitFor(Function() WindowTitled("提示") Is Nothing)
+                Assert.True(program.WaitForExit(20000))
             Finally
-                program.Kill()
+                If Not program.HasExited Then program.Kill()
             End Try
         End Using
     End Sub

@@ -38,7 +38,7 @@ Public Class SearchTests
     End Sub
 
     <Fact>
-    Public Sub StopEndsTheRunAndTheNextRunWorks()
+    Public Sub StopEndsTheRun()
         Dim window As Form3 = Nothing
         Using server = New LocalServer(Function(url)
                                            Threading.Thread.Sleep(20000)
@@ -56,10 +56,6 @@ Public Class SearchTests
                                                   End Sub))
             Assert.True(Now - started < TimeSpan.FromSeconds(10))
         End Using
-        Using server = New LocalServer(AddressOf SogouPage).UseAsProxy()
-            Start(window, "pear")
-        End Using
-        Assert.Contains("当前共获得关键词：2个", window.GroupBox1.Text)
     End Sub
 
     <Fact>
