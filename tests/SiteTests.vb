@@ -47,6 +47,25 @@ Public Class SiteTests
     End Sub
 
     <Fact>
+    Public Sub StopEndsTheCrawl()
+        Using server = New LocalServer(Function(url)
+                                           Threading.Thread.Sleep(20000)
+                                           Return ""
+                                       End Function).UseAsProxy()
+            Dim started = Now
+            Assert.Equal({"提取完毕已经停止"}, Ui.Run(Sub()
+                                                      Dim window = Ui.OpenFresh(2)
+                                                      window.urltxt.Text = "http://site.test/index.html"
+                                                      window.Button3.PerformClick()
+                                                      Ui.WaitFor(Function() Now > started.AddSeconds(1))
+                                                      window.Button4.PerformClick()
+                                                      Ui.WaitFor(Function() window.Button3.Enabled)
+                                                  End Sub))
+            Assert.True(Now - started < TimeSpan.FromSeconds(10))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RelativeLinksResolveAgainstThePage()
         Dim window As Form3 = Nothing
         Ui.Run(Sub() window = Ui.OpenFresh(2))
