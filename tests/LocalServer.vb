@@ -23,6 +23,14 @@ Public Class LocalServer
         server.Start()
     End Sub
 
+    ''' <summary>A server that answers nothing for 20 seconds, for the tests of the stop buttons.</summary>
+    Public Shared Function Hanging() As LocalServer
+        Return New LocalServer(Function(url)
+                                   Thread.Sleep(20000)
+                                   Return ""
+                               End Function)
+    End Function
+
     Public ReadOnly Property Port As Integer
         Get
             Return CType(listener.LocalEndpoint, IPEndPoint).Port

@@ -63,10 +63,7 @@ Public Class ProxyTests
             Assert.Equal({"127.0.0.1 可用", "127.0.0.2 不可用"}, Statuses(window))
             Assert.Equal({"127.0.0.1:" & proxy.Port}, File.ReadAllLines(FileAt("okproxy.txt")))
         End Using
-        Using slow As New LocalServer(Function(url)
-                                          Threading.Thread.Sleep(20000)
-                                          Return "Google"
-                                      End Function)
+        Using slow = LocalServer.Hanging()
             Ui.Run(Sub() window = Ui.OpenFresh(3))
             Import(window, "127.0.0.1:" & slow.Port)
             Dim started = Now

@@ -40,10 +40,7 @@ Public Class SearchTests
     <Fact>
     Public Sub StopEndsTheRun()
         Dim window As Form3 = Nothing
-        Using server = New LocalServer(Function(url)
-                                           Threading.Thread.Sleep(20000)
-                                           Return ""
-                                       End Function).UseAsProxy()
+        Using server = LocalServer.Hanging().UseAsProxy()
             Ui.Run(Sub() window = Ui.OpenFresh(1))
             File.WriteAllText(FileAt("seeds.txt"), "apple")
             window.keytxt.Text = FileAt("seeds.txt")

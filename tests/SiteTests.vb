@@ -48,10 +48,7 @@ Public Class SiteTests
 
     <Fact>
     Public Sub StopEndsTheCrawl()
-        Using server = New LocalServer(Function(url)
-                                           Threading.Thread.Sleep(20000)
-                                           Return ""
-                                       End Function).UseAsProxy()
+        Using server = LocalServer.Hanging().UseAsProxy()
             Dim started = Now
             Assert.Equal({"提取完毕已经停止"}, Ui.Run(Sub()
                                                       Dim window = Ui.OpenFresh(2)

@@ -4,7 +4,7 @@ Imports System.Data.SQLite
 
 Public Class WindowTests
     <Fact>
-    Public Sub StartMakesDatabaseFillsChoicesAndTabsSwitchPanels()
+    Public Sub StartMakesDatabaseFillsChoicesAndTabsAndDragWork()
         Ui.Run(Sub()
                    Dim window = Ui.OpenFresh()
                    Using conn As New SQLiteConnection("Data Source=" & FileAt("task.db"))
@@ -28,6 +28,12 @@ Public Class WindowTests
                            Assert.Equal(i = j, panels(j).Visible)
                        Next
                    Next
+                   Dim before = window.Location
+                   Dim press = GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                   Dim drag = GetType(Control).GetMethod("OnMouseMove", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                   press.Invoke(window.PictureBox2, {New MouseEventArgs(MouseButtons.Left, 1, 10, 5, 0)})
+                   drag.Invoke(window.PictureBox2, {New MouseEventArgs(MouseButtons.Left, 0, 25, 45, 0)})
+                   Assert.Equal(New Drawing.Point(before.X + 15, before.Y + 40), window.Location)
                End Sub)
     End Sub
 End Class
