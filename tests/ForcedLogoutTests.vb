@@ -34,22 +34,12 @@ Public Class ForcedLogoutTests
         Return Nothing
     End Function
 
-    Private Shared Function CheckServer(ByVal answer As String) As LocalServer
-        Return New LocalServer(Function(url) If(url.Contains("/wxsoftcheck.php?"), answer, Nothing))
-    End Function
-
-    <Fact>
-    Public Sub AnswerEightShowsTheForcedLogoutMessageAndEndsTheProgram()
-        Using server = CheckServer("8")
+    ''' <summary>Starts the program against a check server giving this answer, runs the check, then ends the program.</summary>
+    Private Shared Sub WithProgram(ByVal answer As String, ByVal check As Action(Of LocalServer, Process))
+        Using server As New LocalServer(Function(url) If(url.Contains("/wxsoftcheck.php?"), answer, Nothing))
             Dim program = Run("mono", "part.exe", server)
             Try
-                Dim box As String = Nothing
-                Ui.WaitFor(Function()
-                               box = WindowTitled("提示")
-                               Return box IsNot Nothing
-                           End Function)
-                Run("xdotool", "mousemove --window " & box & " 97 52 click 1").WaitForExit()
-                Assert.True(program.WaitForExit(20000))
+                check(server, program)
             Finally
                 If Not program.HasExited Then program.Kill()
             End Try
@@ -57,16 +47,24 @@ Public Class ForcedLogoutTests
     End Sub
 
     <Fact>
+    Public Sub AnswerEightShowsTheForcedLogoutMessageAndEndsTheProgram()
+        WithProgram("8", Sub(server, program)
+                             Dim box As String = Nothing
+                             Ui.WaitFor(Function()
+                                            box = WindowTitled("提示")
+                                            Return box IsNot Nothing
+                                        End Function)
+                             Run("xdotool", "mousemove --window " & box & " 97 52 click 1").WaitForExit()
+                             Assert.True(program.WaitForExit(20000))
+                         End Sub)
+    End Sub
+
+    <Fact>
     Public Sub OtherAnswerLetsTheProgramRunOn()
-        Using server = CheckServer("0")
-            Dim program = Run("mono", "part.exe", server)
-            Try
-                Ui.WaitFor(Function() server.Requests.Count >= 2)
-                Assert.False(program.HasExited)
-                Assert.Null(WindowTitled("提示"))
-            Finally
-                program.Kill()
-            End Try
-        End Using
+        WithProgram("0", Sub(server, program)
+                             Ui.WaitFor(Function() server.Requests.Count >= 2)
+                             Assert.False(program.HasExited)
+                             Assert.Null(WindowTitled("提示"))
+                         End Sub)
     End Sub
 End Class
