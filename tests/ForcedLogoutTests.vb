@@ -49,13 +49,16 @@ Public Class ForcedLogoutTests
     <Fact>
     Public Sub AnswerEightShowsTheForcedLogoutMessageAndEndsTheProgram()
         WithProgram("8", Sub(server, program)
-                             Dim box As String = Nothing
+                             ' The box may not take a click while it is first drawn, so it is answered again
+                             ' until the program has ended; WaitFor fails if it never ends.
+                             Dim shown = False
                              Ui.WaitFor(Function()
-                                            box = WindowTitled("提示")
-                                            Return box IsNot Nothing
+                                            Dim box = WindowTitled("提示")
+                                            shown = shown Or box IsNot Nothing
+                                            If box IsNot Nothing Then Run("xdotool", "mousemove --window " & box & " 97 52 click 1").WaitForExit()
+                                            Return program.WaitForExit(2000)
                                         End Function)
-                             Run("xdotool", "mousemove --window " & box & " 97 52 click 1").WaitForExit()
-                             Assert.True(program.WaitForExit(20000))
+                             Assert.True(shown)
                          End Sub)
     End Sub
 
