@@ -350,13 +350,14 @@ ERR:
         Dim ips
         Dim count3 As Integer = 0
         Dim conn As SQLite.SQLiteConnection = Nothing
+        Dim Command1 As SQLite.SQLiteCommand = Nothing
         If IPfile.Text <> "" And IO.File.Exists(IPfile.Text) = True Then
             ' Lines are split on CR LF only, so a file with bare LF breaks is read as one line.
             ' Encoding.Default is the system ANSI code page.
             step1 = Split(My.Computer.FileSystem.ReadAllText(IPfile.Text, Encoding.Default), vbNewLine)
             conn = New SQLite.SQLiteConnection("Data Source=" & Application.StartupPath & "\task.db") '创建连接对象
             conn.Open() '打开连接
-            Dim Command1 As New SQLite.SQLiteCommand(conn)
+            Command1 = New SQLite.SQLiteCommand(conn)
             Dim mytransaction As System.Data.Common.DbTransaction
             mytransaction = conn.BeginTransaction()
             Dim i1 As Integer
@@ -400,7 +401,9 @@ ERR:
         End If
 err222:
         If Err.Number <> 0 Then
-            ' Closing rolls the import back and frees the database for the next one.
+            ' Disposing the command, then closing, rolls the import back and frees the database
+            ' for the next one at once; a command left undisposed keeps the write lock.
+            If Command1 IsNot Nothing Then Command1.Dispose()
             If conn IsNot Nothing Then conn.Close()
             MsgBox("导入格式错误", vbOKOnly, "提示")
         End If

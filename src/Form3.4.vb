@@ -370,12 +370,13 @@ ErrH:
         Dim step1, cols
         Dim count3 As Integer = 0
         Dim myconn As SQLiteConnection = Nothing
+        Dim mycmd As SQLiteCommand = Nothing
         If TextBox1.Text <> "" And IO.File.Exists(TextBox1.Text) = True Then
             step1 = Split(My.Computer.FileSystem.ReadAllText(TextBox1.Text, Encoding.Default), vbNewLine)
             myconn = New SQLiteConnection("Data Source=" & Application.StartupPath & "\task.db")
             myconn.Open()
             Dim mytrans As Data.Common.DbTransaction = myconn.BeginTransaction
-            Dim mycmd As New SQLiteCommand("insert into ggkey(keyword,mssl,zhishu,huobi,djdj,ndate) values (@keyword,@mssl,@zhishu,@huobi,@djdj,@ndate)", myconn)
+            mycmd = New SQLiteCommand("insert into ggkey(keyword,mssl,zhishu,huobi,djdj,ndate) values (@keyword,@mssl,@zhishu,@huobi,@djdj,@ndate)", myconn)
             For i = 1 To UBound(step1)
                 cols = Split(step1(i), ",")
                 If cols(0) <> "" And checkggkey(cols(0)) = False Then
@@ -400,6 +401,8 @@ ErrH:
         End If
 ErrH:
         If Err.Number <> 0 Then
+            ' As in Button28, the command is disposed before the close, or the write lock stays.
+            If mycmd IsNot Nothing Then mycmd.Dispose()
             If myconn IsNot Nothing Then myconn.Close()
             MsgBox("导入格式错误", vbOKOnly, "提示")
         End If

@@ -27,7 +27,7 @@ Public Class KeywordDataTests
         Dim window = OpenWithThreeKeywords()
         Assert.Equal({"apple", "banana", "cherry"}, Rows(window.ListView2, 2))
         Assert.Equal({"banana", "1000", "0.1", "CNY", "0.8", Today}, Enumerable.Range(2, 6).Select(Function(c) window.ListView2.Items(1).SubItems(c).Text))
-        Assert.Equal({"导入格式错误"}, Import(window, "Keyword" & vbCrLf & "date,12"))
+        Assert.Equal({"导入格式错误"}, Import(window, "Keyword" & vbCrLf & "date,12,0.3,CNY,1" & vbCrLf & "fig,12"))
         Assert.Equal({"已导入成功关键词1条"}, Import(window, "Keyword" & vbCrLf & "date,12,0.3,CNY,1"))
         window.TextBox1.Text = FileAt("no such.csv")
         Assert.Equal({"请确认导入文件是否存在"}, Ui.Run(Sub() window.Button6.PerformClick()))

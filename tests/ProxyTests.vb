@@ -24,7 +24,7 @@ Public Class ProxyTests
         Assert.Equal("user secret", window.ListView1.Items(2).SubItems(4).Text & " " & window.ListView1.Items(2).SubItems(5).Text)
         Assert.Equal({"导入格式错误"}, Import(window, "10.0.0.4:83"))
         window.dlca.Checked = False
-        Assert.Equal({"导入格式错误"}, Import(window, "10.0.0.5"))
+        Assert.Equal({"导入格式错误"}, Import(window, "10.0.0.6:84" & vbCrLf & "10.0.0.5"))
         Assert.Equal({"已导入成功可用代理1条"}, Import(window, "10.0.0.6:84"))
         window.IPfile.Text = FileAt("no such file.txt")
         Assert.Equal({"请确认导入文件是否存在"}, Ui.Run(Sub() window.Button28.PerformClick()))
