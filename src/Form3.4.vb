@@ -111,11 +111,12 @@ Partial Public Class Form3
     End Sub
     ''' <summary>
     ''' Removes every line of guolv from str. Example: guolv "ab" and "c" on two lines, str "abcd"
-    ''' gives "d". An empty guolv returns str unchanged.
+    ''' gives "d". An empty guolv returns str unchanged. Lines typed into the box are joined with
+    ''' LF alone under Mono, so the lines are split on LF with any CR removed.
     ''' </summary>
     Public Function guolvstr(ByVal str)
         If guolv.Text <> "" Then
-            Dim myguolv() As String = Split(guolv.Text, vbCrLf)
+            Dim myguolv() As String = Split(Replace(guolv.Text, vbCr, ""), vbLf)
             For f = 0 To UBound(myguolv)
                 str = Replace(str, myguolv(f), "")
             Next

@@ -4,18 +4,22 @@ Public Class SiteTests
         {"/a.html", "<html><head><title>Page A</title><meta name=""keywords"" content=""green,yellow""></head><body><a href=""./index.html"">home</a> <a href=""b.html"">b</a></body></html>"},
         {"/b.html", "<html><head><title>Page B</title><meta name=""keywords"" content=""cheap purple""></head><body><a href=""/index.html"">home</a></body></html>"}}
 
+    Private Shared Function SitePage(ByVal url As String) As String
+        Return If(url.StartsWith("http://site.test/") AndAlso Site.ContainsKey(url.Substring(16)), Site(url.Substring(16)), "0")
+    End Function
+
     ''' <summary>Crawls the local site from its index with the field and page limit given; gives back the keywords written.</summary>
     Private Shared Function Crawl(ByVal field As String, ByVal limit As Integer, ByRef pagesAsked As Integer) As String()
         Dim window As Form3 = Nothing
         Dim found = FileAt("sitekeywords", Now.Year & "-" & Now.Month & "-" & Now.Day & ".txt")
         File.Delete(found)
-        Using server = New LocalServer(Function(url) If(url.StartsWith("http://site.test/") AndAlso Site.ContainsKey(url.Substring(16)), Site(url.Substring(16)), "0")).UseAsProxy()
+        Using server = New LocalServer(AddressOf SitePage).UseAsProxy()
             Assert.Equal({"提取完毕已经停止"}, Ui.Run(Sub()
                                                       window = Ui.OpenFresh(2)
                                                       window.urltxt.Text = "http://site.test/index.html"
                                                       window.ca.Text = field
                                                       window.numlmit.Value = limit
-                                                      window.guolv.Text = "cheap " & vbCrLf & "nothing"
+                                                      window.guolv.Text = "cheap " & vbLf & "nothing"
                                                       window.Button3.PerformClick()
                                                       Ui.WaitFor(Function() window.Button3.Enabled)
                                                   End Sub))
