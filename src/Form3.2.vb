@@ -590,6 +590,9 @@ err5:
             ' This status text is not '可用', so Button2 deletes rows that still show it.
             ListView1.Items(i).SubItems(6).Text = "正在检测..."
         Next
+        ' The run counts its own threads from zero: under Mono a thread that Button46 aborted (and
+        ' counted) may still lower checkxc on its own way out.
+        checkxc = 0
         For i = 0 To 9
             allxc2(i) = New Thread(AddressOf checkliveip)
             allxc2(i).Start()

@@ -45,7 +45,7 @@ Public Class ProxyTests
     End Sub
 
     <Fact>
-    Public Sub CheckMarksProxiesThatReachGoogleAndStopEndsTheRun()
+    Public Sub CheckMarksProxiesThatReachGoogleAndStopEndsTheRunAndTheNextCheckItsOwn()
         Dim window As Form3 = Nothing
         Dim closed As New TcpListener(IPAddress.Loopback, 0)
         closed.Start()
@@ -73,6 +73,12 @@ Public Class ProxyTests
                                               Ui.WaitFor(Function() window.Button18.Enabled)
                                           End Sub))
             Assert.True(Now - started < TimeSpan.FromSeconds(6))
+            ' A check after the stop ends only once its own threads have checked every row.
+            Assert.Equal({"已经停止"}, Ui.Run(Sub()
+                                              window.Button18.PerformClick()
+                                              Ui.WaitFor(Function() window.Button18.Enabled)
+                                          End Sub))
+            Assert.Equal({"127.0.0.1 不可用"}, Statuses(window))
         End Using
     End Sub
 

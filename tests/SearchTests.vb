@@ -38,8 +38,10 @@ Public Class SearchTests
     End Sub
 
     <Fact>
-    Public Sub StopEndsTheRun()
+    Public Sub StopEndsTheRunAndTheNextStartDoesItsWholeRun()
         Dim window As Form3 = Nothing
+        Dim found = FileAt("searchkeywords", Now.Year & "-" & Now.Month & "-" & Now.Day & ".txt")
+        File.Delete(found)
         Using server = LocalServer.Hanging().UseAsProxy()
             Ui.Run(Sub() window = Ui.OpenFresh(1))
             File.WriteAllText(FileAt("seeds.txt"), "apple")
@@ -53,6 +55,14 @@ Public Class SearchTests
                                                   End Sub))
             Assert.True(Now - started < TimeSpan.FromSeconds(10))
         End Using
+        ' The seed pear's page is slow, so its thread is the last one still working.
+        Using server = New LocalServer(Function(url)
+                                           If url.EndsWith("=pear") Then Threading.Thread.Sleep(2000)
+                                           Return SogouPage(url)
+                                       End Function).UseAsProxy()
+            Assert.Equal({"提取完毕已经停止"}, Start(window, "apple" & vbCrLf & "pear" & vbCrLf))
+        End Using
+        Assert.Equal({"apple juice", "apple pie", "pear tart"}, File.ReadAllLines(found).OrderBy(Function(k) k))
     End Sub
 
     <Fact>

@@ -50,12 +50,17 @@ Public Class SiteTests
         Assert.Equal(1, pages)
     End Sub
 
+    ''' <summary>
+    ''' Stops a crawl, then crawls the site three times in the same window with page limits 0, 1 and 0:
+    ''' each start crawls from its own start URL and counts its pages from zero.
+    ''' </summary>
     <Fact>
-    Public Sub StopEndsTheCrawl()
+    Public Sub StopEndsTheCrawlAndEachNextStartCrawlsAnew()
+        Dim window As Form3 = Nothing
         Using server = LocalServer.Hanging().UseAsProxy()
             Dim started = Now
             Assert.Equal({"提取完毕已经停止"}, Ui.Run(Sub()
-                                                      Dim window = Ui.OpenFresh(2)
+                                                      window = Ui.OpenFresh(2)
                                                       window.urltxt.Text = "http://site.test/index.html"
                                                       window.Button3.PerformClick()
                                                       Ui.WaitFor(Function() Now > started.AddSeconds(1))
@@ -63,6 +68,17 @@ Public Class SiteTests
                                                       Ui.WaitFor(Function() window.Button3.Enabled)
                                                   End Sub))
             Assert.True(Now - started < TimeSpan.FromSeconds(10))
+        End Using
+        Using server = New LocalServer(AddressOf SitePage).UseAsProxy()
+            For Each limitAndPages In {({0, 3}), ({1, 1}), ({0, 3})}
+                Dim asked = server.Requests.Where(Function(url) url.StartsWith("http://site.test/")).Count()
+                window.numlmit.Value = limitAndPages(0)
+                Assert.Equal({"提取完毕已经停止"}, Ui.Run(Sub()
+                                                          window.Button3.PerformClick()
+                                                          Ui.WaitFor(Function() window.Button3.Enabled)
+                                                      End Sub))
+                Assert.Equal(limitAndPages(1), server.Requests.Where(Function(url) url.StartsWith("http://site.test/")).Count() - asked)
+            Next
         End Using
     End Sub
 
