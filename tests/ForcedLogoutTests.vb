@@ -10,8 +10,13 @@ Public Class ForcedLogoutTests
     Private Const Display As String = ":93"
     Private ReadOnly screen As Process = Process.Start("Xvfb", Display & " -screen 0 1280x1024x24")
 
+    ''' <summary>Waits until the display takes connections; its socket file alone can come first.</summary>
     Public Sub New()
-        Ui.WaitFor(Function() File.Exists("/tmp/.X11-unix/X93"))
+        Ui.WaitFor(Function()
+                       Dim probe = Run("xdotool", "getdisplaygeometry")
+                       probe.WaitForExit()
+                       Return probe.ExitCode = 0
+                   End Function)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -49,10 +49,19 @@ Public Class LocalServer
                 ThreadPool.QueueUserWorkItem(Sub() Answer(client))
             Loop
         Catch ex As SocketException
+        Catch ex As ObjectDisposedException
         End Try
     End Sub
 
+    ''' <summary>A client that has gone, such as a request aborted by a stop, gets no answer.</summary>
     Private Sub Answer(ByVal client As TcpClient)
+        Try
+            AnswerRequest(client)
+        Catch ex As IO.IOException
+        End Try
+    End Sub
+
+    Private Sub AnswerRequest(ByVal client As TcpClient)
         Using client
             Dim stream = client.GetStream()
             Dim reader As New IO.StreamReader(stream, Encoding.ASCII)
