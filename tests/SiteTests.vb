@@ -8,6 +8,10 @@ Public Class SiteTests
         Return If(url.StartsWith("http://site.test/") AndAlso Site.ContainsKey(url.Substring(16)), Site(url.Substring(16)), "0")
     End Function
 
+    Private Shared Function SitePagesAsked(ByVal server As LocalServer) As Integer
+        Return server.Requests.Where(Function(url) url.StartsWith("http://site.test/")).Count()
+    End Function
+
     ''' <summary>Crawls the local site from its index with the field and page limit given; gives back the keywords written.</summary>
     Private Shared Function Crawl(ByVal field As String, ByVal limit As Integer, ByRef pagesAsked As Integer) As String()
         Dim window As Form3 = Nothing
@@ -23,7 +27,7 @@ Public Class SiteTests
                                                       window.Button3.PerformClick()
                                                       Ui.WaitFor(Function() window.Button3.Enabled)
                                                   End Sub))
-            pagesAsked = server.Requests.Where(Function(url) url.StartsWith("http://site.test/")).Count()
+            pagesAsked = SitePagesAsked(server)
         End Using
         Assert.Contains("已经停止", window.TextBox5.Text)
         Dim keywords = File.ReadAllLines(found)
@@ -71,13 +75,13 @@ Public Class SiteTests
         End Using
         Using server = New LocalServer(AddressOf SitePage).UseAsProxy()
             For Each limitAndPages In {({0, 3}), ({1, 1}), ({0, 3})}
-                Dim asked = server.Requests.Where(Function(url) url.StartsWith("http://site.test/")).Count()
+                Dim asked = SitePagesAsked(server)
                 window.numlmit.Value = limitAndPages(0)
                 Assert.Equal({"提取完毕已经停止"}, Ui.Run(Sub()
                                                           window.Button3.PerformClick()
                                                           Ui.WaitFor(Function() window.Button3.Enabled)
                                                       End Sub))
-                Assert.Equal(limitAndPages(1), server.Requests.Where(Function(url) url.StartsWith("http://site.test/")).Count() - asked)
+                Assert.Equal(limitAndPages(1), SitePagesAsked(server) - asked)
             Next
         End Using
     End Sub
