@@ -325,6 +325,8 @@ ptDiff.Y)
 ' A successful run also falls through this label; Err.Number is 0 then and the body is kept.
 ERR:
         If Err.Number <> 0 Then
+            ' A request left open, as when Button30 aborts the thread, would keep one of the host's connections.
+            If request IsNot Nothing Then request.Abort()
             getbaidu = ""
         End If
     End Function

@@ -42,25 +42,33 @@ Public Class SearchTests
         Dim window As Form3 = Nothing
         Dim found = FileAt("searchkeywords", Now.Year & "-" & Now.Month & "-" & Now.Day & ".txt")
         File.Delete(found)
-        Using server = LocalServer.Hanging().UseAsProxy()
+        ' A started program has two connections to a host; the proxy check raises that for the whole process.
+        Net.ServicePointManager.DefaultConnectionLimit = 2
+        ' One proxy for both runs, as a user has. It holds the pages of the first run, which is
+        ' stopped while both connections wait on them. The next run's seed pear is slow, so its
+        ' thread is the last one still working.
+        Dim holding = True
+        Using server = New LocalServer(Function(url)
+                                           If holding And url.Contains("sogou") Then Threading.Thread.Sleep(20000)
+                                           If url.EndsWith("=pear") Then Threading.Thread.Sleep(2000)
+                                           Return SogouPage(url)
+                                       End Function).UseAsProxy()
             Ui.Run(Sub() window = Ui.OpenFresh(1))
-            File.WriteAllText(FileAt("seeds.txt"), "apple")
+            File.WriteAllText(FileAt("seeds.txt"), "fig" & vbCrLf & "kiwi")
             window.keytxt.Text = FileAt("seeds.txt")
+            window.ComboBox1.Text = "Sogou.com"
             Dim started = Now
             Assert.Equal({"提取完毕已经停止"}, Ui.Run(Sub()
                                                       window.Button31.PerformClick()
-                                                      Ui.WaitFor(Function() Now > started.AddSeconds(1))
+                                                      Ui.WaitFor(Function() server.Requests.FindAll(Function(url) url.Contains("sogou")).Count = 2)
                                                       window.Button30.PerformClick()
                                                       Ui.WaitFor(Function() window.Button31.Enabled)
                                                   End Sub))
             Assert.True(Now - started < TimeSpan.FromSeconds(10))
-        End Using
-        ' The seed pear's page is slow, so its thread is the last one still working.
-        Using server = New LocalServer(Function(url)
-                                           If url.EndsWith("=pear") Then Threading.Thread.Sleep(2000)
-                                           Return SogouPage(url)
-                                       End Function).UseAsProxy()
+            holding = False
+            started = Now
             Assert.Equal({"提取完毕已经停止"}, Start(window, "apple" & vbCrLf & "pear" & vbCrLf))
+            Assert.True(Now - started < TimeSpan.FromSeconds(10))
         End Using
         Assert.Equal({"apple juice", "apple pie", "pear tart"}, File.ReadAllLines(found).OrderBy(Function(k) k))
     End Sub
