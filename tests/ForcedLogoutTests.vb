@@ -54,13 +54,14 @@ Public Class ForcedLogoutTests
     <Fact>
     Public Sub AnswerEightShowsTheForcedLogoutMessageAndEndsTheProgram()
         WithProgram("8", Sub(server, program)
-                             ' The box may not take a click while it is first drawn, so it is answered again
-                             ' until the program has ended; WaitFor fails if it never ends.
+                             ' Return answers the box whatever its size, which the fonts decide. The box may
+                             ' not take it while it is first drawn, so it is answered again until the program
+                             ' has ended; WaitFor fails if it never ends.
                              Dim shown = False
                              Ui.WaitFor(Function()
                                             Dim box = WindowTitled("提示")
                                             shown = shown Or box IsNot Nothing
-                                            If box IsNot Nothing Then Run("xdotool", "mousemove --window " & box & " 97 52 click 1").WaitForExit()
+                                            If box IsNot Nothing Then Run("xdotool", "key --window " & box & " Return").WaitForExit()
                                             Return program.WaitForExit(2000)
                                         End Function)
                              Assert.True(shown)
