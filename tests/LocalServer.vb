@@ -53,7 +53,7 @@ Public Class LocalServer
         End Try
     End Sub
 
-    ''' <summary>A client that has gone, such as a request aborted by a stop, gets no answer.</summary>
+    ''' <summary>A client that has gone, such as a request aborted by a stop, gets no answer, even when it went before it asked.</summary>
     Private Sub Answer(ByVal client As TcpClient)
         Try
             AnswerRequest(client)
@@ -65,7 +65,9 @@ Public Class LocalServer
         Using client
             Dim stream = client.GetStream()
             Dim reader As New IO.StreamReader(stream, Encoding.ASCII)
-            Dim url = reader.ReadLine().Split(" "c)(1)
+            Dim line = reader.ReadLine()
+            If line Is Nothing Then Return
+            Dim url = line.Split(" "c)(1)
             Do While reader.ReadLine() <> ""
             Loop
             SyncLock Requests
