@@ -46,7 +46,9 @@ Public Class LocalServer
         Try
             Do
                 Dim client = listener.AcceptTcpClient()
-                ThreadPool.QueueUserWorkItem(Sub() Answer(client))
+                ' A thread of its own: held answers would keep the pool's threads from later clients.
+                Dim answering As New Thread(Sub() Answer(client)) With {.IsBackground = True}
+                answering.Start()
             Loop
         Catch ex As SocketException
         Catch ex As ObjectDisposedException

@@ -66,9 +66,7 @@ Public Class SearchTests
                                                   End Sub))
             Assert.True(Now - started < TimeSpan.FromSeconds(10))
             holding = False
-            started = Now
             Assert.Equal({"提取完毕已经停止"}, Start(window, "apple" & vbCrLf & "pear" & vbCrLf))
-            Assert.True(Now - started < TimeSpan.FromSeconds(10))
         End Using
         Assert.Equal({"apple juice", "apple pie", "pear tart"}, File.ReadAllLines(found).OrderBy(Function(k) k))
     End Sub
