@@ -13,10 +13,10 @@ Public Class SearchTests
         Return "<table><tr>" & String.Join("", found.Select(Function(k) "<td><a href=""/web?query=" & k & """>" & k & "</a></td>")) & "</tr></table>"
     End Function
 
-    Private Shared Function Start(ByVal window As Form3, ByVal seeds As String) As List(Of String)
+    Private Shared Function Start(ByVal window As Form3, ByVal seeds As String, Optional ByVal engine As String = "Sogou.com") As List(Of String)
         File.WriteAllText(FileAt("seeds.txt"), seeds)
         window.keytxt.Text = FileAt("seeds.txt")
-        window.ComboBox1.Text = "Sogou.com"
+        window.ComboBox1.Text = engine
         Return Ui.Run(Sub()
                           window.Button31.PerformClick()
                           Ui.WaitFor(Function() window.Button31.Enabled)
@@ -69,6 +69,21 @@ Public Class SearchTests
             Assert.Equal({"提取完毕已经停止"}, Start(window, "apple" & vbCrLf & "pear" & vbCrLf))
         End Using
         Assert.Equal({"apple juice", "apple pie", "pear tart"}, File.ReadAllLines(found).OrderBy(Function(k) k))
+    End Sub
+
+    ''' <summary>Google goes through the proxy list; one thread meets a proxy it cannot use, then another.</summary>
+    <Fact>
+    Public Sub GoogleRunEndsWhenEachProxyFails()
+        Dim window As Form3 = Nothing
+        Ui.Run(Sub() window = Ui.OpenFresh(3))
+        File.WriteAllText(FileAt("proxies.txt"), "10.3.0.1:x" & vbCrLf & "10.3.0.2:y")
+        window.IPfile.Text = FileAt("proxies.txt")
+        Assert.Equal({"已导入成功可用代理2条"}, Ui.Run(Sub()
+                                                    window.Button28.PerformClick()
+                                                    Ui.Click(window.PictureBox5)
+                                                End Sub))
+        window.zqxc.Value = 1
+        Assert.Equal({"提取完毕已经停止"}, Start(window, "fig" & vbCrLf & "kiwi" & vbCrLf & "lime", "Google.com"))
     End Sub
 
     <Fact>
