@@ -290,7 +290,7 @@ ptDiff.Y)
         For i = 1 To Val(zqxc.Value)
             If zhuaquxc(i).IsAlive Then
                 zhuaquxc(i).Abort()
-                xcs = xcs - 1
+                Interlocked.Decrement(xcs)
             End If
         Next
     End Sub
@@ -566,7 +566,7 @@ err5:
             ' still alive.
             If allxc2(i).IsAlive Then
                 allxc2(i).Abort()
-                checkxc = checkxc - 1
+                Interlocked.Decrement(checkxc)
             End If
         Next
 
@@ -598,7 +598,7 @@ err5:
         For i = 0 To 9
             allxc2(i) = New Thread(AddressOf checkliveip)
             allxc2(i).Start()
-            checkxc = checkxc + 1
+            Interlocked.Increment(checkxc)
             ' Starts are spaced 100 ms apart on the UI thread, so the window is blocked for about
             ' a second.
             Thread.Sleep(100)

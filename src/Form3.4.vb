@@ -15,15 +15,15 @@ Partial Public Class Form3
 
     ''' <summary>
     ''' Worker loop for one crawl thread. ca picks the field to extract: "Keywords", "Title" or
-    ''' "Description". Every exit path lowers MP_LineNumber, which Timer3_Tick watches to know when
-    ''' all workers have stopped.
+    ''' "Description". Every exit path lowers MP_LineNumber, atomically as workers may end at once;
+    ''' Timer3_Tick watches it to know when all workers have stopped.
     ''' </summary>
     Private Sub getahtml(ca)
         While True
             ' Queue empty: count this worker as finished before leaving.
-            If allurls.Count <= 0 Then MP_LineNumber -= 1 : Exit While
+            If allurls.Count <= 0 Then Interlocked.Decrement(MP_LineNumber) : Exit While
             ' A limit of 0 in numlmit turns the page limit off.
-            If zongshu > numlmit.Value And numlmit.Value > 0 Then MP_LineNumber -= 1 : Exit While
+            If zongshu > numlmit.Value And numlmit.Value > 0 Then Interlocked.Decrement(MP_LineNumber) : Exit While
             Dim url As Object = Geturl()
             Dim domain As String = getdomain(url)
             Dim html = gethtml(url)
@@ -223,7 +223,7 @@ Partial Public Class Form3
         For i = 1 To Val(xcnum.Value)
             If allxc(i).IsAlive = True Then
                 allxc(i).Abort()
-                MP_LineNumber -= 1
+                Interlocked.Decrement(MP_LineNumber)
             End If
         Next
     End Sub
