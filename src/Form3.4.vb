@@ -33,14 +33,15 @@ Partial Public Class Form3
             Dim pattern As String = "(?is)<a[^>]*?href=(['""]?)(?<url>[^'""\s>]+)\1[^>]*>(?<text>(?:(?!</?a\b).)*)</a>"
             Dim newurl
             Dim r As New Regex(pattern)
-            ' Matching runs on lowercased HTML, so every collected URL is lowercase as well.
-            Dim m As System.Text.RegularExpressions.MatchCollection = r.Matches(html.ToString.ToLower)
+            ' Matching runs on the HTML as sent, so each URL keeps its case for the server.
+            Dim m As System.Text.RegularExpressions.MatchCollection = r.Matches(html.ToString)
             For Each mt As Match In m
                 '遍历出所有Link
-                If Not mt.Groups("url").Value = "" Then
-                    ' Any href without "http" anywhere in it is resolved against the current page
-                    ' URL.
-                    If InStr(mt.Groups("url").Value, "http") = 0 Then
+                ' Mail and script links name no page, so they are not resolved as paths.
+                If Not mt.Groups("url").Value = "" And Not Regex.IsMatch(mt.Groups("url").Value, "^(mailto|javascript):", RegexOptions.IgnoreCase) Then
+                    ' Any href without "http" anywhere in it, in any case, is resolved against the
+                    ' current page URL.
+                    If InStr(mt.Groups("url").Value, "http", CompareMethod.Text) = 0 Then
                         newurl = getnewurl(url, mt.Groups("url").Value)
                     Else
                         newurl = mt.Groups("url").Value
@@ -50,12 +51,15 @@ Partial Public Class Form3
                         ' the crawl on one site.
                         If Not InStr(newurl, domain) = 0 Then
                             ' A URL is counted, recorded and queued only the first time checkcf
-                            ' reports it unseen.
+                            ' reports it unseen. keyTaskMux, which Geturl takes too, keeps other
+                            ' workers out between the check and the add.
+                            keyTaskMux.WaitOne()
                             If checkcf(newurl) = False Then
                                 zongshu += 1
                                 quanbuurls = quanbuurls + (newurl & vbCrLf)
                                 allurls.Add(newurl)
                             End If
+                            keyTaskMux.ReleaseMutex()
                         End If
                     End If
                 End If
@@ -126,11 +130,10 @@ Partial Public Class Form3
         End If
     End Function
     ''' <summary>
-    ''' True when str occurs anywhere in quanbuurls, so a URL that is a substring of one already
-    ''' recorded also counts as seen.
+    ''' True when str is one of the lines of quanbuurls, where each recorded URL ends with vbCrLf.
     ''' </summary>
     Public Function checkcf(ByVal str) As Boolean
-        If InStr(quanbuurls, str) Then
+        If InStr(vbCrLf & quanbuurls, vbCrLf & str & vbCrLf) Then
             Return True
         Else
             Return False

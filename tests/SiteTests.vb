@@ -2,7 +2,8 @@ Public Class SiteTests
     Private Shared ReadOnly Site As New Dictionary(Of String, String) From {
         {"/index.html", "<html><head><title>Home Page</title><meta name=""keywords"" content=""Red,green,cheap blue""></head><body><a href=""/a.html"">a</a> <a href=""b.html"">b</a> <a href=""http://elsewhere.test/x.html"">x</a></body></html>"},
         {"/a.html", "<html><head><title>Page A</title><meta name=""keywords"" content=""green,yellow""></head><body><a href=""./index.html"">home</a> <a href=""b.html"">b</a></body></html>"},
-        {"/b.html", "<html><head><title>Page B</title><meta name=""keywords"" content=""cheap purple""></head><body><a href=""/index.html"">home</a></body></html>"}}
+        {"/b.html", "<html><head><title>Page B</title><meta name=""keywords"" content=""cheap purple""></head><body><a href=""/index.html"">home</a> <a href=""/b"">b2</a></body></html>"},
+        {"/b", "<html><head><title>Page B2</title><meta name=""keywords"" content=""orange""></head></html>"}}
 
     Private Shared Function SitePage(ByVal url As String) As String
         Return If(url.StartsWith("http://site.test/") AndAlso Site.ContainsKey(url.Substring(16)), Site(url.Substring(16)), "0")
@@ -38,13 +39,14 @@ Public Class SiteTests
     <Fact>
     Public Sub CrawlTakesEachPagesKeywordsSplitAndFiltered()
         Dim pages As Integer
-        Assert.Equal({"blue", "green", "purple", "red", "yellow"}, Crawl("Keywords", 0, pages))
-        Assert.Equal(3, pages)
+        Assert.Equal({"blue", "green", "orange", "purple", "red", "yellow"}, Crawl("Keywords", 0, pages))
+        ' /b is a page of its own, though its URL begins that of /b.html.
+        Assert.Equal(4, pages)
     End Sub
 
     <Fact>
     Public Sub CrawlTakesTitles()
-        Assert.Equal({"home page", "page a", "page b"}, Crawl("Title", 0, 0))
+        Assert.Equal({"home page", "page a", "page b", "page b2"}, Crawl("Title", 0, 0))
     End Sub
 
     <Fact>
@@ -74,7 +76,7 @@ Public Class SiteTests
             Assert.True(Now - started < TimeSpan.FromSeconds(10))
         End Using
         Using server = New LocalServer(AddressOf SitePage).UseAsProxy()
-            For Each limitAndPages In {({0, 3}), ({1, 1}), ({0, 3})}
+            For Each limitAndPages In {({0, 4}), ({1, 1}), ({0, 4})}
                 Dim asked = SitePagesAsked(server)
                 window.numlmit.Value = limitAndPages(0)
                 Assert.Equal({"提取完毕已经停止"}, Ui.Run(Sub()
