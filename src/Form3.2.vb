@@ -79,6 +79,9 @@ Partial Public Class Form3
         myreader.Close() '关闭Reader
         conn.Close() '关闭连接
 ERR:
+        ' After an error the reader and connection are still open and would keep the file locked.
+        If myreader IsNot Nothing Then myreader.Close()
+        If conn IsNot Nothing Then conn.Close()
     End Sub
     ''' <summary>
     ''' Works like loadlistview3, for the ggkey table. Seven columns are taken by position: hidden
@@ -126,6 +129,9 @@ ERR:
         myreader.Close() '关闭Reader
         conn.Close() '关闭连接
 ERR:
+        ' After an error the reader and connection are still open and would keep the file locked.
+        If myreader IsNot Nothing Then myreader.Close()
+        If conn IsNot Nothing Then conn.Close()
     End Sub
     Private Sub PictureBox3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox3.Click
         Me.WindowState = FormWindowState.Minimized

@@ -307,6 +307,8 @@ ErrH:
 
     Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
         On Error GoTo ErrH
+        Dim myconn As SQLiteConnection = Nothing
+        Dim mytmp As SQLiteDataReader = Nothing
         ' An empty search box leaves the list as it is.
         If TextBox3.Text <> "" Then
             With Me.ListView2
@@ -326,14 +328,14 @@ ErrH:
                 .CheckBoxes = True
             End With
             Dim ID As Long
-            Dim myconn As New SQLiteConnection("Data Source=" & Application.StartupPath & "\task.db")
+            myconn = New SQLiteConnection("Data Source=" & Application.StartupPath & "\task.db")
             myconn.Open()
             Dim mycmd As New SQLiteCommand(myconn)
             mycmd.CommandText = "select * from ggkey where keyword like @keyword"
             ' The search text is passed as a parameter inside %...%, matching it anywhere in the
             ' keyword.
             mycmd.Parameters.AddWithValue("@keyword", "%" & TextBox3.Text & "%")
-            Dim mytmp As SQLiteDataReader = mycmd.ExecuteReader()
+            mytmp = mycmd.ExecuteReader()
             ID = 0
             Do While mytmp.Read
                 Dim lvi As ListViewItem = ListView2.Items.Add(ID)
@@ -345,6 +347,9 @@ ErrH:
             myconn.Close()
         End If
 ErrH:
+        ' After an error the reader and connection are still open and would keep the file locked.
+        If mytmp IsNot Nothing Then mytmp.Close()
+        If myconn IsNot Nothing Then myconn.Close()
 
     End Sub
 

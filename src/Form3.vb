@@ -246,6 +246,9 @@ Partial Public Class Form3
         dr.Close()
         conn1.Close() '关闭数据库
 L0:
+        ' After an error the reader and connection are still open and would keep the file locked.
+        If dr IsNot Nothing Then dr.Close()
+        If conn1 IsNot Nothing Then conn1.Close()
     End Sub
 
 End Class

@@ -1,3 +1,4 @@
+Imports System.Data.SQLite
 Imports System.Reflection
 
 Public Class KeywordDataTests
@@ -73,6 +74,28 @@ Public Class KeywordDataTests
                                           Assert.Empty(window.ListView2.Items)
                                       End Sub))
         Assert.Equal({"apple", "banana", "cherry"}, File.ReadAllLines(exported))
+    End Sub
+
+    ''' <summary>A NULL cell, as another program may leave, ends a list there; the deletes after it still work.</summary>
+    <Fact>
+    Public Sub ListsStoppedByANullCellLeaveTheDatabaseFree()
+        Dim window As Form3 = Nothing
+        Ui.Run(Sub() window = Ui.OpenFresh(4))
+        Using conn As New SQLiteConnection("Data Source=" & FileAt("task.db"))
+            conn.Open()
+            Using cmd As New SQLiteCommand("insert into keywords(keyword) values ('red'), (NULL); insert into ggkey(keyword) values ('apple')", conn)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        Ui.Run(Sub()
+                   window.Button13.PerformClick()
+                   Assert.Equal("red", window.ListView3.Items(0).SubItems(2).Text)
+                   window.Button15.PerformClick()
+                   Assert.Empty(window.ListView3.Items)
+                   window.Button8.PerformClick()
+                   window.Button11.PerformClick()
+                   Assert.Empty(window.ListView2.Items)
+               End Sub)
     End Sub
 
     <Fact>
