@@ -483,6 +483,9 @@ err222:
         loadlistview()
 err2:
         If Err.Number <> 0 Then
+            ' As in Button28, the command is disposed before the close, or the write lock stays.
+            If Command1 IsNot Nothing Then Command1.Dispose()
+            If conn IsNot Nothing Then conn.Close()
             MsgBox("获取错误", vbOKOnly, "提示")
         End If
     End Sub
@@ -529,6 +532,9 @@ err3:
         loadlistview()
 err40:
         If Err.Number <> 0 Then
+            ' Rolling back, then closing, frees the database that the open transaction holds.
+            If mypross IsNot Nothing Then mypross.Rollback()
+            If conn IsNot Nothing Then conn.Close()
             MsgBox("删除出错", vbOKOnly, "提示")
         End If
     End Sub
@@ -561,6 +567,9 @@ err40:
         loadlistview()
 err5:
         If Err.Number <> 0 Then
+            ' Rolling back, then closing, frees the database that the open transaction holds.
+            If mypross IsNot Nothing Then mypross.Rollback()
+            If conn IsNot Nothing Then conn.Close()
             MsgBox("删除出错", vbOKOnly, "提示")
         End If
     End Sub

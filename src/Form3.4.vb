@@ -291,6 +291,9 @@ Partial Public Class Form3
         loadlistview2()
 ErrH:
         If Err.Number <> 0 Then
+            ' Rolling back, then closing, frees the database that the open transaction holds.
+            If mytrans IsNot Nothing Then mytrans.Rollback()
+            If myconn IsNot Nothing Then myconn.Close()
             MsgBox("删除出错", vbOKOnly, "提示")
         End If
     End Sub
@@ -498,6 +501,9 @@ ErrH:
         loadlistview3()
 ErrH:
         If Err.Number <> 0 Then
+            ' Rolling back, then closing, frees the database that the open transaction holds.
+            If mytrans IsNot Nothing Then mytrans.Rollback()
+            If myconn IsNot Nothing Then myconn.Close()
             MsgBox("删除出错", vbOKOnly, "提示")
         End If
     End Sub

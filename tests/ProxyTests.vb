@@ -39,9 +39,15 @@ Public Class ProxyTests
                                                         window = Ui.OpenFresh(3)
                                                         window.Button19.PerformClick()
                                                     End Sub))
+            Assert.Equal({"10.1.0.1 尚未检测", "10.1.0.2 尚未检测", "10.1.0.3 尚未检测", "10.1.0.4 尚未检测", "10.1.0.5 尚未检测"}, Statuses(window))
+            Assert.Equal({"10.1.0.1:8080", "10.1.0.2:8080", "10.1.0.3:8080", "10.1.0.4:8080", "10.1.0.5:8080"}, File.ReadAllLines(FileAt("proxy.txt")))
+            ' A fetch that fails after its first insert leaves the database free for the next import.
+            File.Delete(FileAt("proxy.txt"))
+            Directory.CreateDirectory(FileAt("proxy.txt"))
+            Assert.Equal({"获取错误"}, Ui.Run(Sub() window.Button19.PerformClick()))
         End Using
-        Assert.Equal({"10.1.0.1 尚未检测", "10.1.0.2 尚未检测", "10.1.0.3 尚未检测", "10.1.0.4 尚未检测", "10.1.0.5 尚未检测"}, Statuses(window))
-        Assert.Equal({"10.1.0.1:8080", "10.1.0.2:8080", "10.1.0.3:8080", "10.1.0.4:8080", "10.1.0.5:8080"}, File.ReadAllLines(FileAt("proxy.txt")))
+        Directory.Delete(FileAt("proxy.txt"))
+        Assert.Equal({"已导入成功可用代理1条"}, Import(window, "10.1.2.1:80"))
     End Sub
 
     <Fact>
