@@ -130,7 +130,7 @@ skip:
             If Bytes(i) < &H80 Then
                 i = i + 1
                 n = n + 1
-            ElseIf (Bytes(i) And &HE0) = &HC0 And (Bytes(i + 1) And &HC0) = &H80 Then
+            ElseIf i + 1 < End8 AndAlso (Bytes(i) And &HE0) = &HC0 AndAlso (Bytes(i + 1) And &HC0) = &H80 Then
                 i = i + 2
             ElseIf i + 2 < End8 Then
                 If (Bytes(i) And &HF0) = &HE0 And (Bytes(i + 1) And &HC0) = &H80 And (Bytes(i + 2) And &HC0) = &H80 Then
@@ -176,7 +176,7 @@ skip:
 
         winhttp = CreateObject("Msxml2.ServerXMLHTTP")
         winhttp.Open("GET", url, False)
-        winhttp.setRequestHeader("UserAgent", "Mozilla/5.0 (compatible; MSIE 9.0; Windows NT 6.1; WOW64; Trident/5.0)")
+        winhttp.setRequestHeader("User-Agent", "Mozilla/5.0 (compatible; MSIE 9.0; Windows NT 6.1; WOW64; Trident/5.0)")
         winhttp.send()
         t1a = Now
 t1:

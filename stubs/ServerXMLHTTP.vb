@@ -13,7 +13,8 @@ Public Class ServerXMLHTTP
     End Sub
 
     Public Sub setRequestHeader(ByVal name As String, ByVal value As String)
-        request.Headers(name) = value
+        ' HttpWebRequest takes User-Agent only through its property.
+        If name = "User-Agent" Then request.UserAgent = value Else request.Headers(name) = value
     End Sub
 
     Public Sub send()
