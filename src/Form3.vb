@@ -3,7 +3,6 @@ Imports System.Threading
 Imports System.IO
 Imports System.Text
 Imports System.Data.SQLite
-Imports AxShockwaveFlashObjects
 
 Partial Public Class Form3
     Inherits System.Windows.Forms.Form
