@@ -420,14 +420,14 @@ ErrH:
         End If
     End Sub
     ''' <summary>
-    ''' Exact-match lookup; "" &amp; qqun turns Nothing into an empty string before binding.
+    ''' Exact-match lookup; "" &amp; keyword turns Nothing into an empty string before binding.
     ''' </summary>
-    Public Function checkggkey(ByVal qqun) As Boolean
+    Public Function checkggkey(ByVal keyword) As Boolean
         Dim myconn As New SQLiteConnection("Data Source=" & Application.StartupPath & "\task.db")
         myconn.Open()
         Dim mycmd As New SQLiteCommand(myconn)
         mycmd.CommandText = "select * from ggkey where keyword=@keyword"
-        mycmd.Parameters.AddWithValue("@keyword", "" & qqun)
+        mycmd.Parameters.AddWithValue("@keyword", "" & keyword)
         Dim mytmp As SQLiteDataReader = mycmd.ExecuteReader()
         If mytmp.HasRows Then
             checkggkey = True

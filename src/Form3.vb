@@ -54,7 +54,7 @@ Partial Public Class Form3
             ' the dated file all hold the escaped form.
             str = Replace(str, "'", "''")
             ' An empty string is skipped even when it is not a duplicate.
-            If (checkqqun(str) = False) And (str <> "") Then
+            If (checkkeyword(str) = False) And (str <> "") Then
                 zqsl += 1
                 ' Only keywords taken from site pages raise zongkey; search-result keywords raise
                 ' zqsl alone.
@@ -91,7 +91,7 @@ Partial Public Class Form3
             str = Replace(str, "'", "''")
             ' Because a duplicate is matched against zkey, the cost of each check grows with every
             ' keyword already kept.
-            If (checkqqun(str) = False) And (str <> "") Then
+            If (checkkeyword(str) = False) And (str <> "") Then
                 zqsl += 1
                 zkey = zkey & str & vbCrLf  '组合关键词
                 allkeywords.Add(str)
@@ -127,14 +127,14 @@ Partial Public Class Form3
             ListView1.Items(str).SubItems(6).Text = "不可用"
         End If
     End Sub
-    Function checkqqun(ByVal qqun As Object) As Boolean
-        checkqqun = False
-        Dim willerrorQQ() As String = Split(zkey, vbCrLf)
+    Function checkkeyword(ByVal keyword As Object) As Boolean
+        checkkeyword = False
+        Dim keywords() As String = Split(zkey, vbCrLf)
         ' Every entry in zkey ends with vbCrLf, so the last split element is always empty;
         ' stopping one short skips it.
-        For I As Integer = 0 To UBound(willerrorQQ) - 1
-            If willerrorQQ(I) = qqun Then
-                checkqqun = True
+        For I As Integer = 0 To UBound(keywords) - 1
+            If keywords(I) = keyword Then
+                checkkeyword = True
                 Exit For
             End If
         Next
