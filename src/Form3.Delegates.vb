@@ -8,5 +8,5 @@ Partial Public Class Form3
     Public Delegate Sub jieshule(ByVal YesOrNo As Boolean)
     Public Delegate Sub hdl(ByVal str As String, ByVal YesOrNo As Boolean)
     Public Delegate Sub tiquing(ByVal str As String, ByVal YesOrNo As Boolean)
-    Public Delegate Sub zqshuchuinfo(ByVal str As Integer, ByVal YesOrNo As Boolean)
+    Public Delegate Sub zqshuchuinfo(ByVal row As Integer, ByVal YesOrNo As Boolean)
 End Class

@@ -117,14 +117,14 @@ Partial Public Class Form3
             TextBox2.Text = TextBox2.Text & str & vbCrLf
         End If
     End Sub
-    Sub zqshuchubox(ByVal str As Integer, ByVal YesOrNo As Boolean)
+    Sub zqshuchubox(ByVal row As Integer, ByVal YesOrNo As Boolean)
         If YesOrNo = True Then
-            ' str is a row index in ListView1. SubItems(2) and (3) are the IP and port, since
-            ' column 0 is the row number and column 1 the hidden id.
-            My.Computer.FileSystem.WriteAllText(Application.StartupPath & "\okproxy.txt", ListView1.Items(str).SubItems(2).Text & ":" & ListView1.Items(str).SubItems(3).Text & vbCrLf, True)
-            ListView1.Items(str).SubItems(6).Text = "可用"
+            ' In a ListView1 row, SubItems(2) and (3) are the IP and port, since column 0 is the row
+            ' number and column 1 the hidden id.
+            My.Computer.FileSystem.WriteAllText(Application.StartupPath & "\okproxy.txt", ListView1.Items(row).SubItems(2).Text & ":" & ListView1.Items(row).SubItems(3).Text & vbCrLf, True)
+            ListView1.Items(row).SubItems(6).Text = "可用"
         Else
-            ListView1.Items(str).SubItems(6).Text = "不可用"
+            ListView1.Items(row).SubItems(6).Text = "不可用"
         End If
     End Sub
     Function checkkeyword(ByVal keyword As Object) As Boolean
