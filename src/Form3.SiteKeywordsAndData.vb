@@ -8,22 +8,22 @@ Partial Public Class Form3
     Inherits System.Windows.Forms.Form
 
     Dim quanbuurls As String
-    Dim zongshu, MP_LineNumber As Integer
+    Dim zongshu, crawlxc As Integer
     Dim allurls As New Collection
     Dim allxc() As Thread
     Public tiquk As tiqukey = AddressOf tiqukeybox
 
     ''' <summary>
     ''' Worker loop for one crawl thread. ca picks the field to extract: "Keywords", "Title" or
-    ''' "Description". Every exit path lowers MP_LineNumber, atomically as workers may end at once;
+    ''' "Description". Every exit path lowers crawlxc, atomically as workers may end at once;
     ''' Timer3_Tick watches it to know when all workers have stopped.
     ''' </summary>
     Private Sub getahtml(ca)
         While True
             ' Queue empty: count this worker as finished before leaving.
-            If allurls.Count <= 0 Then Interlocked.Decrement(MP_LineNumber) : Exit While
+            If allurls.Count <= 0 Then Interlocked.Decrement(crawlxc) : Exit While
             ' A limit of 0 in numlmit turns the page limit off.
-            If zongshu > numlmit.Value And numlmit.Value > 0 Then Interlocked.Decrement(MP_LineNumber) : Exit While
+            If zongshu > numlmit.Value And numlmit.Value > 0 Then Interlocked.Decrement(crawlxc) : Exit While
             Dim url As Object = Geturl()
             Dim domain As String = getdomain(url)
             Dim html = gethtml(url)
@@ -201,12 +201,12 @@ Partial Public Class Form3
         Return myu
     End Function
     ''' <summary>
-    ''' Shows the running keyword count. When MP_LineNumber reaches zero every worker has exited, so
+    ''' Shows the running keyword count. When crawlxc reaches zero every worker has exited, so
     ''' the timer stops and the start button is enabled again.
     ''' </summary>
     Private Sub Timer3_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer3.Tick
         GroupBox2.Text = "提取状态输出(当前共获得关键词：" & zongkey & "个)"
-        If MP_LineNumber <= 0 Then
+        If crawlxc <= 0 Then
             Timer3.Enabled = False
             Button4.Enabled = False
             Button3.Enabled = True
@@ -226,7 +226,7 @@ Partial Public Class Form3
         For i = 1 To Val(xcnum.Value)
             If allxc(i).IsAlive = True Then
                 allxc(i).Abort()
-                Interlocked.Decrement(MP_LineNumber)
+                Interlocked.Decrement(crawlxc)
             End If
         Next
     End Sub
