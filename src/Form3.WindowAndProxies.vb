@@ -304,7 +304,7 @@ ptDiff.Y)
     ''' Returns the page body as text, or "" on any error, so callers cannot tell an empty page from
     ''' a failure.
     ''' </summary>
-    Function getbaidu(ByVal url As String, ByVal refer As String)
+    Function getpage(ByVal url As String, ByVal refer As String)
         On Error GoTo ERR
         Dim request As HttpWebRequest
         Dim response As HttpWebResponse
@@ -327,13 +327,13 @@ ptDiff.Y)
         Dim st As String
         st = sr.ReadToEnd
         request.Abort()
-        getbaidu = st
+        getpage = st
 ' A successful run also falls through this label; Err.Number is 0 then and the body is kept.
 ERR:
         If Err.Number <> 0 Then
             ' A request left open, as when Button30 aborts the thread, would keep one of the host's connections.
             If request IsNot Nothing Then request.Abort()
-            getbaidu = ""
+            getpage = ""
         End If
     End Function
 
