@@ -371,10 +371,10 @@ ERR:
             Dim i1 As Integer
             For i1 = 0 To UBound(step1)
                 ips = Split(step1(i1), ":")
-                ' And evaluates both sides, so checkurl also runs for blank lines, which the empty
-                ' test then skips. checkurl uses its own connection and sees only committed rows,
+                ' And evaluates both sides, so isnewip also runs for blank lines, which the empty
+                ' test then skips. isnewip uses its own connection and sees only committed rows,
                 ' so an IP repeated within the same file is not caught.
-                If checkurl(ips(0)) And ips(0) <> "" Then
+                If isnewip(ips(0)) And ips(0) <> "" Then
                     Command1.Parameters.Clear()
                     If dlca.Checked = False Then
                         Command1.CommandText = "insert into IPlist(IP,Port,username,pswd,status) values (@ip,@port,'','','尚未检测');"
@@ -422,12 +422,12 @@ err222:
     ''' True when the IP is not yet in IPlist. The match is on IP alone, so the same IP with another
     ''' port counts as present.
     ''' </summary>
-    Function checkurl(ByVal str) As Boolean
+    Function isnewip(ByVal ip) As Boolean
         Dim conn As New SQLite.SQLiteConnection("Data Source=" + Application.StartupPath + "\task.db") '创建连接对象
         conn.Open() '打开连接
         Dim Command1 As New SQLite.SQLiteCommand(conn)
         Command1.CommandText = "select * from IPlist where IP=@ip"
-        Command1.Parameters.AddWithValue("@ip", str)
+        Command1.Parameters.AddWithValue("@ip", ip)
         Dim myreader As SQLite.SQLiteDataReader = Command1.ExecuteReader '创建DataReader
         Dim hasRows As Boolean = myreader.HasRows()
         myreader.Close()
@@ -448,15 +448,15 @@ err222:
         conn.Open()
         Command1 = New SQLite.SQLiteCommand(conn)
         Dim mytransaction As System.Data.Common.DbTransaction = conn.BeginTransaction()
-        Dim ips, ipd, portd
+        Dim html, ipd, portd
         For i1 = 1 To 5
-            ' Five pages are fetched. Matches are inserted without the checkurl test, so repeated
+            ' Five pages are fetched. Matches are inserted without the isnewip test, so repeated
             ' IPs are stored again.
-            ips = gethtml("http://www.proxysource.example/proxy/" & i1 & ".html")
+            html = gethtml("http://www.proxysource.example/proxy/" & i1 & ".html")
             ' ip and port are captured from the third and fourth cells of a table row; [^"] keeps
             ' each capture from crossing a quote.
             Dim proxyRegex As New Regex("<td></td>[^>]*<td><img[^>]*src[^>]*/></td>[^>]*<td>(?<ip>[^""]*)</td>[^>]*<td>(?<port>[^""]*)</td>[^>]*<td>[^>]*</td>[^>]*<td>[^>]*</td>[^>]*<td>[^>]*</td>[^>]*<td>[^>]*<div[^>]*title=[^>]*class=""bar"">")
-            Dim matches As MatchCollection = proxyRegex.Matches(ips)
+            Dim matches As MatchCollection = proxyRegex.Matches(html)
             Dim proxyMatch As Match
             For Each proxyMatch In matches
                 ipd = proxyMatch.Groups("ip").Value
