@@ -223,7 +223,7 @@ Partial Public Class Form3
         On Error Resume Next
         isworking = False
 
-        For i = 1 To Val(xcnum.Value)
+        For i = 1 To xcnum.Value
             If allxc(i).IsAlive = True Then
                 allxc(i).Abort()
                 Interlocked.Decrement(crawlxc)

@@ -293,7 +293,7 @@ ptDiff.Y)
         isworking = False
         ' zhuaquxc is indexed from 1 to the zqxc value. xcs drops only for threads that were still
         ' alive when aborted.
-        For i = 1 To Val(zqxc.Value)
+        For i = 1 To zqxc.Value
             If zhuaquxc(i).IsAlive Then
                 zhuaquxc(i).Abort()
                 Interlocked.Decrement(xcs)
@@ -308,9 +308,7 @@ ptDiff.Y)
         On Error GoTo ERR
         Dim request As HttpWebRequest
         Dim response As HttpWebResponse
-        Dim sUrl As String
-        sUrl = url
-        request = DirectCast(WebRequest.Create(New Uri(sUrl)), HttpWebRequest)
+        request = DirectCast(WebRequest.Create(New Uri(url)), HttpWebRequest)
         request.Referer = refer
         ' 300000 ms is 5 minutes per request.
         request.Timeout = 300000
@@ -324,10 +322,8 @@ ptDiff.Y)
         response = DirectCast(request.GetResponse(), HttpWebResponse)
         Dim sm As System.IO.Stream = response.GetResponseStream()
         Dim sr As New StreamReader(sm)
-        Dim st As String
-        st = sr.ReadToEnd
+        getpage = sr.ReadToEnd
         request.Abort()
-        getpage = st
 ' A successful run also falls through this label; Err.Number is 0 then and the body is kept.
 ERR:
         If Err.Number <> 0 Then

@@ -38,9 +38,6 @@ skip:
     '提交post数据
     Public Function senddata(ByVal data, ByVal url, ByVal refer)
         On Error Resume Next
-        Dim buff_begin As String
-        Dim path As String
-        path = System.AppDomain.CurrentDomain.SetupInformation.ApplicationBase
         Dim str_data As String = CType(data, String)
         ' ASCII encoding, so the caller must percent-encode any non-ASCII form values.
         Dim send_data As Byte() = Encoding.ASCII.GetBytes(str_data)
