@@ -311,7 +311,7 @@ ErrH:
     Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
         On Error GoTo ErrH
         Dim myconn As SQLiteConnection = Nothing
-        Dim mytmp As SQLiteDataReader = Nothing
+        Dim myreader As SQLiteDataReader = Nothing
         ' An empty search box leaves the list as it is.
         If TextBox3.Text <> "" Then
             With Me.ListView2
@@ -338,20 +338,20 @@ ErrH:
             ' The search text is passed as a parameter inside %...%, matching it anywhere in the
             ' keyword.
             mycmd.Parameters.AddWithValue("@keyword", "%" & TextBox3.Text & "%")
-            mytmp = mycmd.ExecuteReader()
+            myreader = mycmd.ExecuteReader()
             ID = 0
-            Do While mytmp.Read
+            Do While myreader.Read
                 Dim lvi As ListViewItem = ListView2.Items.Add(ID)
                 ' The first seven table columns fill the subitems in order, after the row number.
-                lvi.SubItems.AddRange(New String() {mytmp(0), mytmp(1), mytmp(2), mytmp(3), mytmp(4), mytmp(5), mytmp(6)})
+                lvi.SubItems.AddRange(New String() {myreader(0), myreader(1), myreader(2), myreader(3), myreader(4), myreader(5), myreader(6)})
                 ID += 1
             Loop
-            mytmp.Close()
+            myreader.Close()
             myconn.Close()
         End If
 ErrH:
         ' After an error the reader and connection are still open and would keep the file locked.
-        If mytmp IsNot Nothing Then mytmp.Close()
+        If myreader IsNot Nothing Then myreader.Close()
         If myconn IsNot Nothing Then myconn.Close()
 
     End Sub
@@ -379,18 +379,18 @@ ErrH:
     ''' </summary>
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         On Error GoTo ErrH
-        Dim step1, cols
-        Dim count3 As Integer = 0
+        Dim lines, cols
+        Dim count As Integer = 0
         Dim myconn As SQLiteConnection = Nothing
         Dim mycmd As SQLiteCommand = Nothing
         If TextBox1.Text <> "" And IO.File.Exists(TextBox1.Text) = True Then
-            step1 = Split(My.Computer.FileSystem.ReadAllText(TextBox1.Text, Encoding.Default), vbNewLine)
+            lines = Split(My.Computer.FileSystem.ReadAllText(TextBox1.Text, Encoding.Default), vbNewLine)
             myconn = New SQLiteConnection("Data Source=" & Application.StartupPath & "\task.db")
             myconn.Open()
             Dim mytrans As Data.Common.DbTransaction = myconn.BeginTransaction
             mycmd = New SQLiteCommand("insert into ggkey(keyword,mssl,zhishu,huobi,djdj,ndate) values (@keyword,@mssl,@zhishu,@huobi,@djdj,@ndate)", myconn)
-            For i = 1 To UBound(step1)
-                cols = Split(step1(i), ",")
+            For i = 1 To UBound(lines)
+                cols = Split(lines(i), ",")
                 If cols(0) <> "" And checkggkey(cols(0)) = False Then
                     mycmd.Parameters.Clear()
                     mycmd.Parameters.AddWithValue("@keyword", cols(0))
@@ -400,14 +400,14 @@ ErrH:
                     mycmd.Parameters.AddWithValue("@djdj", cols(4))
                     mycmd.Parameters.AddWithValue("@ndate", Now.Year & "-" & Now.Month & "-" & Now.Day)
                     mycmd.ExecuteNonQuery()
-                    count3 = count3 + 1
+                    count = count + 1
                 End If
             Next
             mytrans.Commit()
             myconn.Close()
             TextBox1.Text = ""
             loadlistview2()
-            MsgBox("已导入成功关键词" & count3 & "条", vbOKOnly, "提示")
+            MsgBox("已导入成功关键词" & count & "条", vbOKOnly, "提示")
         Else
             MsgBox("请确认导入文件是否存在", vbOKOnly, "提示")
         End If
@@ -428,14 +428,14 @@ ErrH:
         Dim mycmd As New SQLiteCommand(myconn)
         mycmd.CommandText = "select * from ggkey where keyword=@keyword"
         mycmd.Parameters.AddWithValue("@keyword", "" & keyword)
-        Dim mytmp As SQLiteDataReader = mycmd.ExecuteReader()
-        If mytmp.HasRows Then
+        Dim myreader As SQLiteDataReader = mycmd.ExecuteReader()
+        If myreader.HasRows Then
             checkggkey = True
         Else
             checkggkey = False
         End If
-        mytmp.Close()
-        mytmp = Nothing
+        myreader.Close()
+        myreader = Nothing
         myconn.Close()
         myconn = Nothing
     End Function

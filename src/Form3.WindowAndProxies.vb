@@ -61,20 +61,20 @@ Partial Public Class Form3
         ' select * ties the list to the table's column order: column 0 goes into the hidden ID
         ' column and column 1 into the keyword column.
         cmd.CommandText = ("select * from keywords")
-        Dim read1 As Int64
+        Dim row As Int64
         Dim myreader As SQLite.SQLiteDataReader = cmd.ExecuteReader '执行查询
-        read1 = 0
+        row = 0
         While myreader.Read '将数据读取到ListView中
             ' The row number starts at 0 and only counts rows for display; it is not the database
             ' ID.
-            Dim item As ListViewItem = Me.ListView3.Items.Add(read1)
+            Dim item As ListViewItem = Me.ListView3.Items.Add(row)
 
             ' A NULL in either column cannot convert to String, so the load stops at that row
             ' through ERR.
             item.SubItems.AddRange(New String() { _
             myreader.Item(0), _
             myreader.Item(1)})
-            read1 = read1 + 1
+            row = row + 1
         End While
         myreader.Close() '关闭Reader
         conn.Close() '关闭连接
@@ -110,11 +110,11 @@ ERR:
         Dim cmd As New SQLite.SQLiteCommand(conn)  '创建SQL命令
 
         cmd.CommandText = ("select * from ggkey")
-        Dim read1 As Int64
+        Dim row As Int64
         Dim myreader As SQLite.SQLiteDataReader = cmd.ExecuteReader '执行查询
-        read1 = 0
+        row = 0
         While myreader.Read '将数据读取到ListView中
-            Dim item As ListViewItem = Me.ListView2.Items.Add(read1)
+            Dim item As ListViewItem = Me.ListView2.Items.Add(row)
 
             item.SubItems.AddRange(New String() { _
             myreader.Item(0), _
@@ -124,7 +124,7 @@ ERR:
             myreader.Item(4), _
             myreader.Item(5), _
             myreader.Item(6)})
-            read1 = read1 + 1
+            row = row + 1
         End While
         myreader.Close() '关闭Reader
         conn.Close() '关闭连接
@@ -350,43 +350,43 @@ ERR:
     ''' </summary>
     Private Sub Button28_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button28.Click
         On Error GoTo err222
-        Dim step1
-        Dim ips
-        Dim count3 As Integer = 0
+        Dim lines
+        Dim fields
+        Dim count As Integer = 0
         Dim conn As SQLite.SQLiteConnection = Nothing
         Dim Command1 As SQLite.SQLiteCommand = Nothing
         If IPfile.Text <> "" And IO.File.Exists(IPfile.Text) = True Then
             ' Lines are split on CR LF only, so a file with bare LF breaks is read as one line.
             ' Encoding.Default is the system ANSI code page.
-            step1 = Split(My.Computer.FileSystem.ReadAllText(IPfile.Text, Encoding.Default), vbNewLine)
+            lines = Split(My.Computer.FileSystem.ReadAllText(IPfile.Text, Encoding.Default), vbNewLine)
             conn = New SQLite.SQLiteConnection("Data Source=" & Application.StartupPath & "\task.db") '创建连接对象
             conn.Open() '打开连接
             Command1 = New SQLite.SQLiteCommand(conn)
             Dim mytransaction As System.Data.Common.DbTransaction
             mytransaction = conn.BeginTransaction()
             Dim i1 As Integer
-            For i1 = 0 To UBound(step1)
-                ips = Split(step1(i1), ":")
+            For i1 = 0 To UBound(lines)
+                fields = Split(lines(i1), ":")
                 ' And evaluates both sides, so isnewip also runs for blank lines, which the empty
                 ' test then skips. isnewip uses its own connection and sees only committed rows,
                 ' so an IP repeated within the same file is not caught.
-                If isnewip(ips(0)) And ips(0) <> "" Then
+                If isnewip(fields(0)) And fields(0) <> "" Then
                     Command1.Parameters.Clear()
                     If dlca.Checked = False Then
                         Command1.CommandText = "insert into IPlist(IP,Port,username,pswd,status) values (@ip,@port,'','','尚未检测');"
-                        Command1.Parameters.AddWithValue("@ip", ips(0))
+                        Command1.Parameters.AddWithValue("@ip", fields(0))
                         ' A line without a port, or without username and password when dlca is
                         ' checked, raises an index error and jumps to err222 before Commit.
-                        Command1.Parameters.AddWithValue("@port", ips(1))
+                        Command1.Parameters.AddWithValue("@port", fields(1))
                     Else
                         Command1.CommandText = "insert into IPlist(IP,Port,username,pswd,status) values (@ip,@port,@username,@pswd,'尚未检测');"
-                        Command1.Parameters.AddWithValue("@ip", ips(0))
-                        Command1.Parameters.AddWithValue("@port", ips(1))
-                        Command1.Parameters.AddWithValue("@username", ips(2))
-                        Command1.Parameters.AddWithValue("@pswd", ips(3))
+                        Command1.Parameters.AddWithValue("@ip", fields(0))
+                        Command1.Parameters.AddWithValue("@port", fields(1))
+                        Command1.Parameters.AddWithValue("@username", fields(2))
+                        Command1.Parameters.AddWithValue("@pswd", fields(3))
                     End If
                     Command1.ExecuteNonQuery()
-                    count3 = count3 + 1
+                    count = count + 1
                 End If
 
 
@@ -399,7 +399,7 @@ ERR:
             IPfile.Text = ""
             loadlistview()
 
-            MsgBox("已导入成功可用代理" & count3 & "条", vbOKOnly, "提示")
+            MsgBox("已导入成功可用代理" & count & "条", vbOKOnly, "提示")
         Else
             MsgBox("请确认导入文件是否存在", vbOKOnly, "提示")
         End If
@@ -439,7 +439,7 @@ err222:
         On Error GoTo err2
         Dim conn As SQLite.SQLiteConnection
         Dim Command1 As SQLite.SQLiteCommand
-        Dim count3 As Integer = 0
+        Dim count As Integer = 0
         conn = New SQLite.SQLiteConnection("Data Source=" & Application.StartupPath & "\task.db")
         conn.Open()
         Command1 = New SQLite.SQLiteCommand(conn)
@@ -465,7 +465,7 @@ err222:
                 ' The file is appended to outside the transaction, so after an error it keeps
                 ' lines whose rows were never committed.
                 My.Computer.FileSystem.WriteAllText(Application.StartupPath & "\proxy.txt", ipd & ":" & portd & vbNewLine, True)
-                count3 = count3 + 1
+                count = count + 1
                 ' DoEvents keeps the window responsive during the download loop, so clicks are
                 ' handled while the transaction is still open.
                 Application.DoEvents()
@@ -475,7 +475,7 @@ err222:
         Next
         mytransaction.Commit()
         conn.Close() '关闭
-        MsgBox("已导入成功可用代理" & count3 & "条", vbOKOnly, "提示")
+        MsgBox("已导入成功可用代理" & count & "条", vbOKOnly, "提示")
         loadlistview()
 err2:
         If Err.Number <> 0 Then
@@ -510,7 +510,7 @@ err3:
         Dim Command1 As SQLite.SQLiteCommand
         conn = New SQLite.SQLiteConnection("Data Source=" & Application.StartupPath & "\task.db")
         conn.Open()
-        Dim mypross As System.Data.Common.DbTransaction = conn.BeginTransaction()
+        Dim mytransaction As System.Data.Common.DbTransaction = conn.BeginTransaction()
         ' All checked rows are deleted in one transaction.
         For i = 0 To ListView1.Items.Count - 1
             If ListView1.Items(i).Checked Then
@@ -523,13 +523,13 @@ err3:
             End If
             Application.DoEvents()
         Next
-        mypross.Commit()
+        mytransaction.Commit()
         conn.Close() '关闭
         loadlistview()
 err40:
         If Err.Number <> 0 Then
             ' Rolling back, then closing, frees the database that the open transaction holds.
-            If mypross IsNot Nothing Then mypross.Rollback()
+            If mytransaction IsNot Nothing Then mytransaction.Rollback()
             If conn IsNot Nothing Then conn.Close()
             MsgBox("删除出错", vbOKOnly, "提示")
         End If
@@ -541,7 +541,7 @@ err40:
         Dim Command1 As SQLite.SQLiteCommand
         conn = New SQLite.SQLiteConnection("Data Source=" & Application.StartupPath & "\task.db")
         conn.Open()
-        Dim mypross As System.Data.Common.DbTransaction = conn.BeginTransaction()
+        Dim mytransaction As System.Data.Common.DbTransaction = conn.BeginTransaction()
         Command1 = New SQLite.SQLiteCommand(conn)
         ' Keeps only rows whose status cell, SubItems(6), reads '可用', and writes that status back.
         ' Every other row is deleted, including rows never checked or still showing '正在检测...'.
@@ -558,13 +558,13 @@ err40:
             End If
             Application.DoEvents()
         Next
-        mypross.Commit()
+        mytransaction.Commit()
         conn.Close() '关闭
         loadlistview()
 err5:
         If Err.Number <> 0 Then
             ' Rolling back, then closing, frees the database that the open transaction holds.
-            If mypross IsNot Nothing Then mypross.Rollback()
+            If mytransaction IsNot Nothing Then mytransaction.Rollback()
             If conn IsNot Nothing Then conn.Close()
             MsgBox("删除出错", vbOKOnly, "提示")
         End If
